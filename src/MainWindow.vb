@@ -59,7 +59,7 @@ Public Class MainWindow
 			Try
 				' CRLF must become LF before lone CR is replaced; in the other order "a\r\nb"
 				' would split into "a", "", "b" and shift every later line number by one.
-				Dim erb As New ERBAnalyzer.ERBFile(item.Value.Replace(Environment.NewLine, vbLf).Replace(vbCr, vbLf).Split(CChar(vbLf)), True, True, True)
+				Dim erb As New ERBAnalyzer.ERBFile(item.Value.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf).Split(CChar(vbLf)), True, True, True)
 				If m_AnalyzedData.ContainsKey(item.Key) Then
 					m_AnalyzedData(item.Key) = erb
 				Else

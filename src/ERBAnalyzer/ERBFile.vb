@@ -168,7 +168,7 @@ Public Structure ERBFile
                             bREPEATSetting = True
                         Case CommandList.erb_BREAK, CommandList.erb_CONTINUE
                             If bREPEATSetting = False Then
-                                Me.AddError(CStr(Me.m_lineData(Me.m_index).command) & "はREPEAT-REND構文の中以外では使えません。")
+                                Me.AddError(New ERB_Database().getERBCommand(Me.m_lineData(Me.m_index).command) & "はREPEAT-REND構文の中以外では使えません。")
                             End If
                         Case CommandList.erb_REND
                             'SIFとの同時使用をチェック
@@ -295,7 +295,7 @@ Public Structure ERBFile
                             End If
                     End Select
             End Select
-            If Me.m_index = Me.m_totalIndex Then
+            If Me.m_index = Me.m_totalIndex - 1 Then
                 If IFCount > 0 Then
                     Me.AddError("ファイル末尾までにIFが閉じ切れていません。", "*** これ以降の行についてはエラーチェックを行いません ***")
                     Exit Sub

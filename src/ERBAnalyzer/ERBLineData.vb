@@ -28,9 +28,6 @@ Public Structure ERBLineData
     ''行の命令ID
     Public ReadOnly Property command() As CommandList
         Get
-            ' Callers never see erb_ADDCHARA through this property; it reads as erb___ERROR_CODE,
-            ' while m_command itself keeps the matched value.
-            If Me.m_command = CommandList.erb_ADDCHARA Then Return CommandList.erb___ERROR_CODE
             Return Me.m_command
         End Get
     End Property

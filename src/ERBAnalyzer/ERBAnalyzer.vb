@@ -146,7 +146,7 @@ Namespace ERBAnalyzer
     End Enum
 
     ''' <summary>
-    ''' eraの変数一覧
+    ''' ERB中の変数一覧
     ''' </summary>
     Public Enum VariableList As Byte
         ''' <summary>A 数値型</summary>

@@ -5,7 +5,10 @@
 ''' </summary>
 Public Class CheckerTests
     Private Shared Sub AssertReported(ByVal source As String, ByVal lineNumber As Integer, ByVal message As String)
-        Dim erb As ERBFile = Analyze(source)
+        AssertReported(Analyze(source), lineNumber, message)
+    End Sub
+
+    Private Shared Sub AssertReported(ByVal erb As ERBFile, ByVal lineNumber As Integer, ByVal message As String)
         If message = "" Then
             Assert.Empty(erb.ErrorList)
         Else
@@ -80,10 +83,11 @@ Public Class CheckerTests
     <InlineData("@F~printl a~", 2, LineKind.CommandLine, CommandList.erb_PRINTL, "命令に小文字を混在させないでください。")>
     <InlineData("@F~FOO BAR~", 2, LineKind.ErrorLine, CommandList.erb___ERROR_CODE, "種類が不明な行です。誤字脱字、スペースの入れ忘れ等がないか確認してください。")>
     Public Sub LineKinds(ByVal source As String, ByVal lineNumber As Integer, ByVal kind As LineKind, ByVal command As CommandList, ByVal message As String)
-        Dim line As ERBLineData = Analyze(source).AnalyzedResults(lineNumber - 1)
+        Dim erb As ERBFile = Analyze(source)
+        Dim line As ERBLineData = erb.AnalyzedResults(lineNumber - 1)
         Assert.Equal(kind, line.kind)
         Assert.Equal(command, line.command)
-        AssertReported(source, lineNumber, message)
+        AssertReported(erb, lineNumber, message)
     End Sub
 
     <Theory>

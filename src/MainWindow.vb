@@ -45,10 +45,10 @@ Public Class MainWindow
 		Dim dataList As New Dictionary(Of String, String)
 		For Each erbFile As String In targetFiles
 			' Every file is read as Shift_JIS before any analysis, outside the Try below. A path
-			' listed twice makes Dictionary.Add throw.
-			Dim sr As New IO.StreamReader(erbFile, System.Text.Encoding.GetEncoding("shift_jis"))
-			dataList.Add(erbFile, sr.ReadToEnd())
-			sr.Close()
+			' listed twice is read into the same entry.
+			Using sr As New IO.StreamReader(erbFile, System.Text.Encoding.GetEncoding("shift_jis"))
+				dataList(erbFile) = sr.ReadToEnd()
+			End Using
 		Next
 
 		For Each item In dataList
@@ -159,10 +159,10 @@ Public Class MainWindow
 			For Each item In IO.Directory.GetFiles(FolderName, "*", IO.SearchOption.AllDirectories)
 				If item.ToUpper.EndsWith(".ERB") Then
 					' GetFiles keeps the form of FolderName, so a relative folder gives paths like
-					' ".\sub\x.ERB". These become "<current dir>\sub\x.ERB" so the keys are
-					' absolute.
+					' ".\sub\x.ERB" or "..\x.ERB". These become full paths under the current
+					' dir so the keys are absolute.
 					If item(0) = "."c Then
-						lst.Add(prefixString & item.TrimStart("."c))
+						lst.Add(IO.Path.GetFullPath(IO.Path.Combine(prefixString, item)))
 					Else
 						lst.Add(item)
 					End If

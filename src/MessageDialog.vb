@@ -1,6 +1,6 @@
 ''' <summary>
-''' The constructor shows the dialog and disables MainWindow. Only OK_Button_Click enables
-''' MainWindow again.
+''' The constructor shows the dialog and disables MainWindow. Closing it, by OK or by the title
+''' bar, enables MainWindow again.
 ''' </summary>
 Public NotInheritable Class MessageDialog
 
@@ -29,5 +29,9 @@ Public NotInheritable Class MessageDialog
         Me.Close()
         MainWindow.Activate()
         Me.Finalize()
+    End Sub
+
+    Private Sub MessageDialog_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        MainWindow.Enabled = True
     End Sub
 End Class

@@ -89,8 +89,8 @@ Public Class TreeView
                                 Call AppendNode(i, Parent(Parent.Length - 1), oneLine.command, ErrorCount, Message)
                                 ' The end line was appended inside its block just above, so it
                                 ' shows as the block's last child. This then drops that block from
-                                ' the stack.
-                                ReDim Preserve Parent(Parent.Length - 2)
+                                ' the stack; an end line with no open block keeps the root entry.
+                                If Parent.Length > 1 Then ReDim Preserve Parent(Parent.Length - 2)
                             Case ERBAnalyzer.CommandList.erb_SIF
                                 'SIFはネストを増やさない
                                 Call AppendNode(i, Parent(Parent.Length - 1), oneLine.command, ErrorCount, Message)

@@ -216,7 +216,7 @@ Public Structure ERBLineData
         Dim splitIdx As Integer = line.IndexOfAny(splitChars)
 
         Dim blankDblIdx As Integer = line.IndexOf("　")
-        If -1 < blankDblIdx AndAlso blankDblIdx < splitIdx Then
+        If -1 < blankDblIdx AndAlso (splitIdx = -1 OrElse blankDblIdx < splitIdx) Then
             Me.m_errorList.Add("区切り文字に全角スペースを使わないでください")
             splitIdx = blankDblIdx
         End If
@@ -594,7 +594,7 @@ Public Structure ERBLineData
         ''行の中の[=][|]群を切り取る (思ったより代入記号の位置は早い)
         Dim substituteChars As Char() = {"="c, "|"c}
         Dim subIdx As Integer = line.IndexOfAny(substituteChars)
-        If subIdx = -1 Then
+        If subIdx < 1 Then
             Me.m_errorList.Add("代入式のようですが、左辺を認識できません。")
             Return line
         End If
@@ -670,7 +670,7 @@ Public Structure ERBLineData
         If leftExpMetaIdx = -1 AndAlso -1 < leftExpRawSep Then  'sepIdx : 式内にメタ文字を含まない場合には、空白やタブを長さとして切り取る
             leftExpString = leftExpression.Substring(0, leftExpRawSep).Trim(" "c, CChar(vbTab))
 
-        ElseIf leftExpRawSep < leftExpMetaIdx Then              'sepIdx : メタ文字の認識並びに分割位置の検索を行う
+        ElseIf -1 < leftExpRawSep AndAlso leftExpRawSep < leftExpMetaIdx Then              'sepIdx : メタ文字の認識並びに分割位置の検索を行う
             leftExpString = leftExpression.Substring(0, leftExpRawSep).Trim(" "c, CChar(vbTab))
 
         ElseIf leftExpMetaIdx < leftExpRawSep Then              'sepIdx :
@@ -728,10 +728,16 @@ Public Structure ERBLineData
             Return rightExpression
         End If
 
+        ' "A ==" leaves nothing after the second =.
+        If String.Equals(rightExpression, "") Then
+            Me.m_errorList.Add("代入式のようですが、右辺がありません。")
+            Return rightExpression
+        End If
+
         Dim splitChars As Char()
         Dim rightHeadIdx As Integer = 0
         Do
-            ' The caller guarantees a non-empty right side, so Chars(0) exists. The letter range
+            ' The right side is not empty here, so Chars(0) exists. The letter range
             ' relies on the line having been uppercased in AnalizeLine. Any other leading
             ' character, such as a quote or a non-ASCII letter, is skipped and reported.
             Select Case rightExpression.Chars(rightHeadIdx)
@@ -1113,7 +1119,7 @@ Public Structure ERBLineData
     'ここからは代入文の直列化を行う関数群である
     ''かっこで分散された数式を一行にする
     Private Function RewriteExpression(ByVal expression As String) As String
-        If String.Equals(expression, "") Then
+        If String.Equals(expression.Trim(" "c, vbTab), "") Then
             Me.m_errorList.Add("命令に対する引数、もしくは括弧中などが空白となっています。記入漏れを確認してください。")
             Return ""
         End If
@@ -1234,7 +1240,9 @@ Public Structure ERBLineData
                                 'オープナーが存在しないのに演算子が使われるのは異常
                                 Dim arrname As String = Exp.Substring(staPos, searchIdx - staPos)
                                 separateList.Add(arrname)
-                                staPos = searchIdx + 1
+                                ' The separator itself is read again by the branch below, so an
+                                ' operator right after the index is kept.
+                                staPos = searchIdx
                                 Exit For
                             End If
 
@@ -1307,8 +1315,10 @@ Public Structure ERBLineData
                         End If
 
                     Case Else
-                        ' Any other operator is taken only when nothing is pending.
-                        If String.Equals(mergedCalcChar, "") Then mergedCalcChar = valueOrOpe
+                        ' Any other operator first flushes a pending one, so the sign in
+                        ' "A*-1" stands as its own token.
+                        If mergedCalcChar.Length > 0 Then reductList.Add(mergedCalcChar)
+                        mergedCalcChar = valueOrOpe
 
                 End Select
 

@@ -532,6 +532,7 @@ Namespace ERBAnalyzer
                      VariableList.erb_RELATION, _
                      VariableList.erb_SOURCE, _
                      VariableList.erb_STAIN, _
+                     VariableList.erb_EQUIP, _
                      VariableList.erb_TEQUIP, _
                      VariableList.erb_ABLNAME, _
                      VariableList.erb_EXPNAME, _

@@ -121,6 +121,9 @@ Public Class CheckerTests
     <InlineData("@F~A = (B + 1) * 2~", "")>
     <InlineData("@F~A=1~", "代入演算子の前にはタブ/スペースを入れてください。")>
     <InlineData("@F~A =~", "代入式のようですが、右辺がありません。")>
+    <InlineData("@F~A ==~", "代入式のようですが、右辺がありません。")>
+    <InlineData("@F~=1~", "代入式のようですが、左辺を認識できません。")>
+    <InlineData("@F~FLAG:(A)=1~", "代入演算子の前にはタブ/スペースを入れてください。")>
     <InlineData("@F~STR:1 =~", "")>
     <InlineData("@F~A == 1~", "代入演算子としても == は使えますが、 = を使うようにしてください。")>
     <InlineData("@F~A += 1~", "")>
@@ -128,12 +131,23 @@ Public Class CheckerTests
     <InlineData("@F~A = 1 + 2)~", "計算式中で右括弧が過剰です。左括弧との組み合わせを確認してください。")>
     <InlineData("@F~A = 1 2~", "変数や数値の連続は式として成立しません。当該行の式チェックはこれ以上行いません。")>
     <InlineData("@F~A = 1 +~", "演算子で式を終えることはできません。")>
+    <InlineData("@F~IF FLAG:(A)+1~ENDIF~", "")>
+    <InlineData("@F~IF  ~ENDIF~", "命令に対する引数、もしくは括弧中などが空白となっています。記入漏れを確認してください。")>
     <InlineData("@F~IF A = 1~ENDIF~", "代入演算子 = は比較式中では使えません。比較演算子か複合代入演算子のタイプミスはありませんか？")>
     <InlineData("@F~FOO = 1~", "FOOは左辺には使えない変数です。")>
     <InlineData("@F~FLAG:9998 = 1~", "")>
     <InlineData("@F~FLAG:9999 = 1~", "9998以下の数字を使用してください。")>
+    <InlineData("@F~EQUIP:0:99 = 1~", "98以下の数字を使用してください。")>
     <InlineData("@F~STR = 1~", "STRを使う場合には、必ずSTR:10のように添え字をつけてください。")>
     Public Sub AssignmentsAndExpressions(ByVal source As String, ByVal message As String)
         AssertReported(source, 2, message)
+    End Sub
+
+    <Fact>
+    Public Sub UnarySignAfterOperatorIsKept()
+        Dim erb As ERBFile = Analyze("@F~A = B * -1~")
+
+        Assert.Equal("A = B * - 1", erb.AnalyzedResults(1).expression)
+        Assert.Empty(erb.ErrorList)
     End Sub
 End Class

@@ -67,6 +67,23 @@ Public Class MainWindowTests
         Assert.Contains(Report(10, "BREAKはREPEAT-REND構文の中以外では使えません。"), text)
     End Sub
 
+    <Fact>
+    Public Sub Job02_ParentFolderAndAFileInItAreCheckedOnce()
+        Dim bad As String = WriteBad("BAD.ERB")
+        Dim before As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = IO.Directory.CreateDirectory(IO.Path.Combine(m_folder, "SUB")).FullName
+        Try
+            Dim files As List(Of String) = CallPrivate(m_window, "GetErbListInFolder", "..")
+            files.Add(bad)
+            CallPrivate(m_window, "AnalyzeManyFiles", files)
+        Finally
+            Environment.CurrentDirectory = before
+        End Try
+
+        Assert.Equal({bad}, m_window.ErrorFileComboBox.Items.Cast(Of String)())
+        Assert.StartsWith("ファイルパス: " & bad, m_window.ResultBox.Text)
+    End Sub
+
     <Theory>
     <InlineData("GOOD.ERB", "エラーはありませんでした。")>
     <InlineData("GOOD.TXT", "ERBファイルは見つかりませんでした。")>
@@ -183,13 +200,28 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub Job10_MessageDialogDisablesMainWindowUntilOk()
+    Public Sub Job09_TreeViewGoesOnAfterAnUnmatchedEnd()
+        WriteErb(m_folder, "TREE.ERB", "ENDIF", "IF A == 1", "ENDIF")
+        AnalyzeFolder()
+        Click(m_window, "ShowTreeView")
+        Dim tree As TreeView = Forms.TreeView
+
+        tree.DisplayAnalyzedFilename.SelectedIndex = 0
+
+        Assert.Equal({"[1] ENDIF ", "[2] IF A == 1"}, tree.EraTreeView.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
+        Assert.Equal("[3] ENDIF ", tree.EraTreeView.Nodes(1).Nodes.Cast(Of TreeNode)().Single().Text)
+    End Sub
+
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub Job10_MessageDialogDisablesMainWindowUntilClosed(ByVal byOk As Boolean)
         Dim dialog As New MessageDialog("テスト")
         Assert.Equal("テスト", dialog.MessageLabel.Text)
         Assert.True(dialog.Visible)
         Assert.False(m_window.Enabled)
 
-        Click(dialog, "OK_Button_Click")
+        If byOk Then Click(dialog, "OK_Button_Click") Else dialog.Close()
 
         Assert.True(m_window.Enabled)
         Assert.Empty(DialogTexts())

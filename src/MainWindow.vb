@@ -272,10 +272,10 @@ Public Class MainWindow
 	End Sub
 
 	Private Sub SwitchEnable()
-		Dim b As Boolean = m_errorFileList.Count > 0
+		Dim hasErrorFiles As Boolean = m_errorFileList.Count > 0
 
 		With Me
-			If Not b Then
+			If Not hasErrorFiles Then
 				.ErrorFileComboBox.Items.Clear()
 				.ResultBox.Clear()
 			End If
@@ -283,10 +283,10 @@ Public Class MainWindow
 			If m_AnalyzedData.Count = 0 Then
 				ShowTreeViewButton.Enabled = False
 			End If
-			.ErrorFileGroup.Enabled = b
-			.ClearErrorMenu.Enabled = b
-			.ClearErrorButton.Enabled = b
-			.ReDoButton.Enabled = b
+			.ErrorFileGroup.Enabled = hasErrorFiles
+			.ClearErrorMenu.Enabled = hasErrorFiles
+			.ClearErrorButton.Enabled = hasErrorFiles
+			.ReDoButton.Enabled = hasErrorFiles
 		End With
 	End Sub
 End Class

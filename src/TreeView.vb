@@ -126,7 +126,7 @@ Public Class TreeView
     Private Sub AppendNode(ByVal Line As Integer, ByVal ParentLine As Integer, ByVal command As ERBAnalyzer.CommandList, ByVal errorCount As Integer, ByVal Commands As String)
         'ツリービューへノードを追加する
         Dim objNodes As System.Windows.Forms.TreeNodeCollection
-        Dim ExistentNote As TreeNode()
+        Dim ExistentNodes As TreeNode()
         Dim Message As String
 
         With Me
@@ -134,9 +134,9 @@ Public Class TreeView
             Message = String.Format("[{0}] {1}", Line, Commands)
             objNodes = .EraTreeView.Nodes()
             If ParentLine <> 0 Then
-                ExistentNote = objNodes.Find(ParentLine.ToString(), True)
-                If ExistentNote.Length <> 0 Then
-                    objNodes = ExistentNote(0).Nodes()
+                ExistentNodes = objNodes.Find(ParentLine.ToString(), True)
+                If ExistentNodes.Length <> 0 Then
+                    objNodes = ExistentNodes(0).Nodes()
                 End If
             End If
             ' Any error overrides the command colour with red on yellow.

@@ -370,15 +370,14 @@ Public Structure ERBLineData
         '代入文であるので、Commandは無視し全ての文字列を数式と判断する
         Dim expression As String = line
 
-        ' Despite its name, this holds the line with trailing spaces and tabs removed.
-        Dim hasTailSpace As String = expression.TrimEnd(" "c, vbTab)
-        If Me.m_canCheckDetails AndAlso hasTailSpace.Length < line.Length Then
+        Dim trimmedExpression As String = expression.TrimEnd(" "c, vbTab)
+        If Me.m_canCheckDetails AndAlso trimmedExpression.Length < line.Length Then
             Me.m_errorList.Add("数式の末尾に余計な空白が入っています。")
         End If
 
-        If Me.m_canCheckExpressions Then hasTailSpace = RewriteAssignExpression(hasTailSpace)
+        If Me.m_canCheckExpressions Then trimmedExpression = RewriteAssignExpression(trimmedExpression)
 
-        Me.m_expression = hasTailSpace
+        Me.m_expression = trimmedExpression
         ' An assignment keeps kind ErrorLine. Returning True only keeps the generic unknown-line
         ' message from being added.
         Me.m_kind = LineKind.ErrorLine
@@ -1100,12 +1099,12 @@ Public Structure ERBLineData
 
         If hasRange Then
             ' Both bounds are inclusive.
-            Dim checkAmple As Single = Single.Parse(checkString)
-            If maximumValue < checkAmple Then
+            Dim checkValue As Single = Single.Parse(checkString)
+            If maximumValue < checkValue Then
                 Me.m_errorList.Add(maximumValue.ToString() & "以下の数字を使用してください。")
                 Return False
             End If
-            If checkAmple < minimumValue Then
+            If checkValue < minimumValue Then
                 Me.m_errorList.Add(minimumValue.ToString() & "以上の数字を使用してください。")
                 Return False
             End If
@@ -1126,26 +1125,26 @@ Public Structure ERBLineData
 
         Dim sepList As List(Of String) = SeparateTerm(expression)                                   '全ての要素の分割
 
-        ' reductionNeed is True right after an operator, when an operand is expected. beginValue
-        ' is the open-paren depth, and preExpression is the previous token, "" at the start.
-        Dim reductionNeed As Boolean = False
-        Dim beginValue As Integer = 0
+        ' operandExpected is True right after an operator. preExpression is the previous token, ""
+        ' at the start.
+        Dim operandExpected As Boolean = False
+        Dim parenDepth As Integer = 0
         Dim preExpression As String = ""
 
         For Each term As String In sepList
             Select Case term
                 Case "("
-                    If Not reductionNeed AndAlso Not String.Equals(preExpression, "(") AndAlso Not String.Equals(preExpression, "") _
+                    If Not operandExpected AndAlso Not String.Equals(preExpression, "(") AndAlso Not String.Equals(preExpression, "") _
                         Then Me.m_errorList.Add("左括弧 ( の前には演算子が必要です。")
-                    beginValue += 1
-                    reductionNeed = False
+                    parenDepth += 1
+                    operandExpected = False
 
                 Case ")"
-                    beginValue -= 1
-                    If 0 > beginValue Then Me.m_errorList.Add("計算式中で右括弧が過剰です。左括弧との組み合わせを確認してください。")
-                    If reductionNeed Then Me.m_errorList.Add("演算子の次に右括弧を入れることはできません。")
+                    parenDepth -= 1
+                    If 0 > parenDepth Then Me.m_errorList.Add("計算式中で右括弧が過剰です。左括弧との組み合わせを確認してください。")
+                    If operandExpected Then Me.m_errorList.Add("演算子の次に右括弧を入れることはできません。")
                     If String.Equals(preExpression, "(") Then Me.m_errorList.Add("括弧対()の中に何もありません。")
-                    reductionNeed = False
+                    operandExpected = False
 
                 Case "="
                     ' A lone = reaches here only when no other operator character is next to it,
@@ -1159,7 +1158,7 @@ Public Structure ERBLineData
                     If String.Equals(preExpression, "+") OrElse String.Equals(preExpression, "-") Then
                         Me.m_errorList.Add("単項演算子 +- の連続はエラーの元なので使わないで下さい。")
                     End If
-                    reductionNeed = True
+                    operandExpected = True
 
                 Case "*", "/", "%", "<", ">", "!=", "==", "&", "|", "&&", "||", "*=", "/=", "%=", "+=", "-=", "<=", ">=", "&=", "|="
                     Select Case preExpression
@@ -1169,11 +1168,11 @@ Public Structure ERBLineData
                             Me.m_errorList.Add("数式の先頭に演算子を入れる場合には、単項演算子 +- 以外は使えません。")
                     End Select
 
-                    If reductionNeed Then Me.m_errorList.Add("演算子項の連続は禁止です。 =< のように順番が間違っているか、= = のように間にスペースが入っていませんか？")
-                    reductionNeed = True
+                    If operandExpected Then Me.m_errorList.Add("演算子項の連続は禁止です。 =< のように順番が間違っているか、= = のように間にスペースが入っていませんか？")
+                    operandExpected = True
 
                 Case Else
-                    If Not String.Equals(preExpression, "") AndAlso Not reductionNeed AndAlso Not String.Equals(preExpression, "(") Then
+                    If Not String.Equals(preExpression, "") AndAlso Not operandExpected AndAlso Not String.Equals(preExpression, "(") Then
                         Me.m_errorList.Add("変数や数値の連続は式として成立しません。当該行の式チェックはこれ以上行いません。")
                         ' Two adjacent operands stop the check, and the input is returned
                         ' unchanged rather than in spaced form.
@@ -1182,14 +1181,14 @@ Public Structure ERBLineData
                     ' Every operand must be a numeric variable or literal. Failures are recorded,
                     ' but the scan goes on.
                     IsVar(term, VarType.Digits)
-                    reductionNeed = False
+                    operandExpected = False
 
             End Select
             preExpression = term
         Next
 
-        If 0 < beginValue Then Me.m_errorList.Add("行末までに括弧が閉じ切れていません。")
-        If reductionNeed Then Me.m_errorList.Add("演算子で式を終えることはできません。")
+        If 0 < parenDepth Then Me.m_errorList.Add("行末までに括弧が閉じ切れていません。")
+        If operandExpected Then Me.m_errorList.Add("演算子で式を終えることはできません。")
 
         Dim rewriteBuilder As New System.Text.StringBuilder(256)
         For Each rewriteExp As String In sepList
@@ -1205,16 +1204,16 @@ Public Structure ERBLineData
 
         '全ての要素を分割
         Dim staPos As Integer
-        Dim substituteChars As Char() = {" "c, CChar(vbTab), "!"c, "%"c, "&"c, _
-                                         "*"c, "+"c, "-"c, "/"c, "<"c, "="c, ">"c, _
-                                         "|"c, "("c, ")"c}
+        Dim separatorChars As Char() = {" "c, CChar(vbTab), "!"c, "%"c, "&"c, _
+                                        "*"c, "+"c, "-"c, "/"c, "<"c, "="c, ">"c, _
+                                        "|"c, "("c, ")"c}
         Do
             Dim parenidx As Integer = Exp.IndexOf(":(", staPos)
-            Dim substbIdx As Integer = Exp.IndexOfAny(substituteChars, staPos)
+            Dim separatorIdx As Integer = Exp.IndexOfAny(separatorChars, staPos)
             ' When ":(" comes before the next separator, the whole array reference is kept as one
             ' token, including its parenthesised index and any spaces or operators inside the
             ' parens.
-            If -1 < parenidx AndAlso parenidx < substbIdx Then           '直後に抜き出すべき変数が存在する場合
+            If -1 < parenidx AndAlso parenidx < separatorIdx Then           '直後に抜き出すべき変数が存在する場合
                 Dim openParens As Integer
                 openParens = 1
                 For searchIdx As Integer = parenidx + 2 To Exp.Length - 1
@@ -1254,7 +1253,7 @@ Public Structure ERBLineData
                     End If
                 Next
             Else
-                If substbIdx = -1 Then
+                If separatorIdx = -1 Then
                     If staPos = -1 Then separateList.Add(Exp)
                     Dim arrname As String = Exp.Substring(staPos)
                     If String.Equals(arrname, "") Then                      '正常な終端
@@ -1265,19 +1264,19 @@ Public Structure ERBLineData
                     End If
                 End If
 
-                If staPos = substbIdx Then
+                If staPos = separatorIdx Then
                     Dim sepchar As String = Exp.Substring(staPos, 1)
                     ' Spaces and tabs end a token but are not kept.
                     If (String.Equals(sepchar, " ") OrElse String.Equals(sepchar, vbTab)) = False Then  '区切り文字がスペースかタブならば追加しない。それ以外ならば追加する。
                         separateList.Add(Exp.Substring(staPos, 1))
                     End If
-                    substbIdx = substbIdx + 1
+                    separatorIdx = separatorIdx + 1
                 Else
-                    Dim arrname As String = Exp.Substring(staPos, substbIdx - staPos)
+                    Dim arrname As String = Exp.Substring(staPos, separatorIdx - staPos)
                     separateList.Add(arrname)
                 End If
 
-                staPos = substbIdx
+                staPos = separatorIdx
             End If
         Loop
 
@@ -1289,7 +1288,7 @@ Public Structure ERBLineData
         For Each valueOrOpe As String In separateList
 
             If valueOrOpe.Length = 1 AndAlso
-                Array.IndexOf(substituteChars, valueOrOpe.Chars(0)) > -1 Then            '一文字の演算子の場合
+                Array.IndexOf(separatorChars, valueOrOpe.Chars(0)) > -1 Then            '一文字の演算子の場合
 
                 Select Case valueOrOpe
                     Case "(", ")"

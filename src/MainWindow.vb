@@ -248,7 +248,6 @@ Public Class MainWindow
 		files.Add(ErrorFileComboBox.Text)
 		CheckFiles(files)
 
-		Dim msg As String = ""
 		If m_errorFileList.Contains(filename) Then
 			'まだエラーが残ってる
 			ErrorFileComboBox.SelectedIndex = selectedIndex

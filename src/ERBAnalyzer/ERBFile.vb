@@ -29,7 +29,6 @@ Public Structure ERBFile
         Me.m_errorList = New Dictionary(Of Integer, List(Of String))
         Me.m_lineData = New List(Of ERBLineData)
         Dim IFCount As Integer
-        Dim funcSetting As New List(Of String) '関数設定フラグ
         Dim bFirstFunction As Boolean = False
         Dim REPEATIFCount As Integer
         Dim ELSESetting As Integer
@@ -39,7 +38,6 @@ Public Structure ERBFile
         IFCount = 0
         REPEATIFCount = 0
         ELSESetting = 0
-        Dim totalLine As Integer = data.Length
         ' The field itself is the loop variable so that AddError can file each message under the
         ' line being checked.
         For Me.m_index = 0 To Me.m_totalIndex - 1

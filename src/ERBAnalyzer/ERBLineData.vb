@@ -836,10 +836,6 @@ Public Structure ERBLineData
             End If
         Next
 
-        '一時検索用
-        Dim digitfound As Boolean = False
-        Dim strfound As Boolean = False
-
         Select Case Types
             Case VarType.Digits
                 If Me.IsNumericVar(VariableNames) Then Return True
@@ -1052,11 +1048,9 @@ Public Structure ERBLineData
         Dim checkString As String = numericString.Trim(" "c, vbTab)
         If String.Equals(checkString, "") Then Return False
 
-        ' signFound counts the characters read so far, so it doubles as the current position. "+"
-        ' or "-" is allowed only at position 0, and "." may be neither first nor last; ".5", "5."
-        ' and "5-" fail, while "12.5" passes with hasDecimal.
+        ' "+" or "-" is allowed only at position 0, and "." may be neither first nor last; ".5",
+        ' "5." and "5-" fail, while "12.5" passes with hasDecimal.
         Dim pointFound As Boolean = False
-        Dim signFound As Integer = 0
 
         For idx As Integer = 0 To checkString.Length - 1
             Select Case checkString.Chars(idx)
@@ -1069,11 +1063,11 @@ Public Structure ERBLineData
                         Me.m_errorList.Add("小数点が２回出てきました。")
                         Return False
                     End If
-                    If signFound = 0 Then
+                    If idx = 0 Then
                         Me.m_errorList.Add("小数点から始まる数値は認められません。")
                         Return False
                     End If
-                    If signFound = checkString.Length - 1 Then
+                    If idx = checkString.Length - 1 Then
                         Me.m_errorList.Add("小数点を数値の末尾に使うことはできません。")
                         Return False
                     End If
@@ -1081,7 +1075,7 @@ Public Structure ERBLineData
 
                 Case "+"c, "-"c
                     '数字の頭にしか使わない
-                    If 0 < signFound Then
+                    If 0 < idx Then
                         Me.m_errorList.Add("単項演算子以外の演算子は数値として使えません。")
                         Return False
                     End If
@@ -1094,7 +1088,6 @@ Public Structure ERBLineData
                     Return False
 
             End Select
-            signFound += 1
         Next
 
         If hasRange Then

@@ -941,7 +941,7 @@ Public Structure ERBLineData
                     ' hasCharactorNumber or a literal from 0 to 16384. The second index is checked
                     ' like a single index.
                     If Not Me.m_ERB_Database.hasCharactorNumber(secondPicked) _
-                        AndAlso Not Me.IsNumericString(VarArray(1), False, True, matrix_min, 16384) Then
+                        AndAlso Not Me.IsNumericString(VarArray(1), False, True, matrix_min, VarLimit.Charactors) Then
                         '不適切なキャラクタコードの記述なので、即刻エラーを吐く
                         Me.m_errorList.Add(VarArray(1) & "は" & VarArray(0) & "の添え字として不適切です。")
                         Return False
